@@ -179,7 +179,7 @@ Partial Public Class upgrades_maintenancemode
     '''</remarks>
     Protected ReadOnly Property Profile() As Global.System.Web.Profile.DefaultProfile
         Get
-            Return CType(CType(Me, Global.System.Web.UI.Page).Context.Profile, Global.System.Web.Profile.DefaultProfile)
+            Return CType(Me.Context.Profile, Global.System.Web.Profile.DefaultProfile)
         End Get
     End Property
 
@@ -191,7 +191,7 @@ Partial Public Class upgrades_maintenancemode
     '''</remarks>
     Protected ReadOnly Property ApplicationInstance() As Global.ASP.global_asax
         Get
-            Return CType(CType(Me, Global.System.Web.UI.Page).Context.ApplicationInstance, Global.ASP.global_asax)
+            Return CType(Me.Context.ApplicationInstance, Global.ASP.global_asax)
         End Get
     End Property
 End Class

@@ -58,7 +58,7 @@ Partial Class upgrades_maintenancemode
             If lastActive.ToString() <> "" Then
                 source = source & "SELECT UserID, COALESCE(FirstName, '') + ' ' + COALESCE(Surname, '') As UsersName, EmailAddress, ? As LastActive , ? As LastActiveSort "
                 parameterValues.Add(lastActive)
-                parameterValues.Add(String.Format("{0:u}", lastActive))
+                parameterValues.Add(String.Format("{0:u}", CDate(lastActive)))
                 source &= "FROM [UserAccounts] "
                 source &= "WHERE (UserID = ?) "
                 parameterValues.Add(item)

@@ -32,7 +32,6 @@ Partial Class upgrades_maintenancemode
         Dim parameterValues As New List(Of Object)
 
         Dim dt As New DataTable
-        dt = New DataTable
 
         dt.Columns.Add("UserID")
         dt.Columns.Add("UsersName")
@@ -41,21 +40,20 @@ Partial Class upgrades_maintenancemode
 
         Dim ActiveUsers As List(Of String) = Application("ActiveUsers")
 
-        For Each item As Object In ActiveUsers
+        For Each item As String In ActiveUsers
             Dim lastActiveList As List(Of String) = Application("LastActiveSessionTime")
-            For Each item2 As Object In lastActiveList
-                Dim s As String = item2.ToString()
+            For Each entry As String In lastActiveList
                 Dim values() As String
 
                 ' Entries have the form "userID¿time". If several entries match the same user, the
                 ' last one wins.
-                values = s.Split("¿"c)
+                values = entry.Split("¿"c)
                 If values(0) = item Then
                     lastActive = values(1)
                 End If
             Next
 
-            If lastActive.ToString() <> "" Then
+            If lastActive <> "" Then
                 source = source & "SELECT UserID, COALESCE(FirstName, '') + ' ' + COALESCE(Surname, '') As UsersName, EmailAddress, ? As LastActive , ? As LastActiveSort "
                 parameterValues.Add(lastActive)
                 parameterValues.Add(String.Format("{0:u}", CDate(lastActive)))
@@ -140,8 +138,7 @@ Partial Class upgrades_maintenancemode
 
         MaintenanceButton1.Visible = False
 
-        Dim sb As String = "enableMainenanceMode();"
-        System.Web.UI.ScriptManager.RegisterStartupScript(Me, Me.GetType(), "AnyTitle", sb.ToString(), True)
+        System.Web.UI.ScriptManager.RegisterStartupScript(Me, Me.GetType(), "AnyTitle", "enableMainenanceMode();", True)
     End Sub
 
     Protected Sub ReturnButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ReturnButton.Click

@@ -40,7 +40,7 @@ Partial Class upgrades_maintenancemode
 
         Dim ActiveUsers As List(Of String) = Application("ActiveUsers")
 
-        For Each item As String In ActiveUsers
+        For Each userID As String In ActiveUsers
             Dim lastActiveList As List(Of String) = Application("LastActiveSessionTime")
             For Each entry As String In lastActiveList
                 Dim values() As String
@@ -48,7 +48,7 @@ Partial Class upgrades_maintenancemode
                 ' Entries have the form "userID¿time". If several entries match the same user, the
                 ' last one wins.
                 values = entry.Split("¿"c)
-                If values(0) = item Then
+                If values(0) = userID Then
                     lastActive = values(1)
                 End If
             Next
@@ -59,7 +59,7 @@ Partial Class upgrades_maintenancemode
                 parameterValues.Add(String.Format("{0:u}", CDate(lastActive)))
                 source &= "FROM [UserAccounts] "
                 source &= "WHERE (UserID = ?) "
-                parameterValues.Add(item)
+                parameterValues.Add(userID)
                 source &= "UNION "
                 i += 1
             End If
@@ -101,7 +101,7 @@ Partial Class upgrades_maintenancemode
 
         RadGrid1.DataSource = dt
 
-        Dim col1 As Telerik.Web.UI.GridBoundColumn = DirectCast(RadGrid1.Columns.FindByUniqueName("LastActive"), Telerik.Web.UI.GridBoundColumn)
+        Dim lastActiveColumn As Telerik.Web.UI.GridBoundColumn = DirectCast(RadGrid1.Columns.FindByUniqueName("LastActive"), Telerik.Web.UI.GridBoundColumn)
 
         ' Uses the user's own culture, otherwise the session culture. For example, en-US gives
         ' "{0:M/d/yyyy h:mm:ss tt}".
@@ -109,11 +109,11 @@ Partial Class upgrades_maintenancemode
             Dim userCulture As String = Session("UserCultureInfo").ToString()
             Dim info As System.Globalization.DateTimeFormatInfo = (New System.Globalization.CultureInfo(userCulture, False)).DateTimeFormat
 
-            col1.DataFormatString = "{0:" & info.ShortDatePattern & " " & info.LongTimePattern & "}"
+            lastActiveColumn.DataFormatString = "{0:" & info.ShortDatePattern & " " & info.LongTimePattern & "}"
         Else
             Dim info As System.Globalization.DateTimeFormatInfo = (New System.Globalization.CultureInfo(Session("CultureInfo").ToString(), False)).DateTimeFormat
 
-            col1.DataFormatString = "{0:" & info.ShortDatePattern & " " & info.LongTimePattern & "}"
+            lastActiveColumn.DataFormatString = "{0:" & info.ShortDatePattern & " " & info.LongTimePattern & "}"
         End If
     End Sub
 

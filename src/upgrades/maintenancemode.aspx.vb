@@ -19,7 +19,6 @@ Partial Class upgrades_maintenancemode
                 MaintenanceButton1.Visible = False
                 ReturnButton.Visible = True
             Else
-                ReturnButton.Visible = True
                 ReturnButton.Visible = False
             End If
         End If
